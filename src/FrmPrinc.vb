@@ -18,6 +18,10 @@ Friend Class FrmPrinc
     ''' </summary>
     Private mPrecFile As ClsFichier = Nothing
     Private mInSelectTV As Boolean = False
+    ''' <summary>
+    ''' The playlist, created by Analyse.
+    ''' </summary>
+    Private DocXml As ClsDocument = Nothing
 
 #Region " Form "
     ''' <summary>
@@ -43,7 +47,18 @@ Friend Class FrmPrinc
         Me.TVAlbum.ExpandAll()
     End Sub
 
-    Private Sub FrmPrinc_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    ''' <summary>
+    ''' Loads playlist.xml in the program's folder, so that the albums are the folders beside it.
+    ''' </summary>
+    Private Sub Analyse()
+        DocXml = New ClsDocument(Path.Combine(My.Application.Info.DirectoryPath, "playlist.xml"))
+    End Sub
+
+    ''' <summary>
+    ''' Runs on FormClosing: Mono's Application.Exit, which ends the program after an unhandled
+    ''' exception, raises no FormClosed.
+    ''' </summary>
+    Private Sub FrmPrinc_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If DocXml IsNot Nothing Then
             DocXml.Dispose()
             DocXml = Nothing
