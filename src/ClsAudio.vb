@@ -145,8 +145,8 @@ Class ClsAudio
                 Else
                     Exit Sub
                 End If
-                ' Removes every copy from both lists before adding it once to mReaded, so the song
-                ' appears only once and counts as played.
+                ' Removes every copy from both lists: the playing song is in neither, as Reading,
+                ' until MusicStop counts it as played.
                 While mRead.IndexOf(mReading) <> -1
                     mRead.Remove(mReading)
                 End While
@@ -155,7 +155,6 @@ Class ClsAudio
                 End While
 
                 NHLog.AddLog("ClsAudio", "Lecture du fichier """ & mReading.FileName & """", NHLog.EPrio.Info)
-                mReaded.Add(mReading)
                 mReading.Readed = True
 
                 ' Each file gets a new graph, so the stored volume is applied again before Run.
