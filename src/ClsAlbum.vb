@@ -142,9 +142,13 @@ Friend Class ClsAlbum
 
                 If Not vExiste Then
                     Dim vNewFichier As New ClsFichier(Me, vFileInfo)
-                    ' A duplicate key is not caught here, so SortedList.Add throws
-                    ' ArgumentException out of this constructor.
-                    mFichiers.Add(vNewFichier.ToString, vNewFichier)
+                    ' Two files of one name with other extensions share a key: the second is
+                    ' logged and left out, as in the folder constructor.
+                    Try
+                        mFichiers.Add(vNewFichier.ToString, vNewFichier)
+                    Catch ex As Exception
+                        LanvoZo.NHLog.NHLog.AddLog("ClsAlbum.New", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
+                    End Try
                 End If
             Next
         End If
