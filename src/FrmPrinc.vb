@@ -75,6 +75,8 @@ Friend Class FrmPrinc
             My.MySettings.Default.WindowState = FormWindowState.Normal
             My.MySettings.Default.FormPos = Me.Location
         End If
+        ' A tray icon still shown at exit makes Mono's finalizer hang the process for a while.
+        Me.NI.Visible = False
         NHLog.NHLog.CloseLog(True)
     End Sub
 
