@@ -82,7 +82,7 @@ Class ClsAudio
 
                             mReading = mRead.Item(lv)
                             ' Songs already flagged as played move to mReaded; files that no
-                            ' longer exist are skipped.
+                            ' longer exist leave the queue.
                             If mReading.Readed Then
                                 mRead.Remove(mReading)
                                 SyncLock mReaded
@@ -93,6 +93,7 @@ Class ClsAudio
                             ElseIf mReading.Exist Then
                                 Exit Do
                             Else
+                                mRead.Remove(mReading)
                                 mReading = Nothing
                                 Continue Do
                             End If
@@ -130,6 +131,7 @@ Class ClsAudio
                             ElseIf mReading.Exist Then
                                 Exit Do
                             Else
+                                mRead.Remove(mReading)
                                 mReading = Nothing
                                 Continue Do
                             End If
