@@ -63,6 +63,7 @@ Public Class JobTests
             Dim vRock = p.Check("Racine/Rock", True)
             Prog.WaitFor(Function() vListed() = "a,b")
             Assert.True(vRock.Nodes(0).Checked)
+            p.Playing()
 
             p.Check("Racine/Rock/Live", False)
             Prog.WaitFor(Function() vListed() = "")
@@ -71,6 +72,7 @@ Public Class JobTests
             p.Check("Racine", True)
             Prog.WaitFor(Function() vListed() = "a,b,c")
             Assert.True(vRock.Checked AndAlso vRock.Nodes(0).Checked)
+            p.Playing()
 
             p.Check("Racine", False)
             p.Check("Racine/Jazz", True)
@@ -316,6 +318,7 @@ Public Class JobTests
             Assert.Equal(New Size(650, 470), LectMp3.My.MySettings.Default.FormSize)
             Assert.Equal(f.Location, LectMp3.My.MySettings.Default.FormPos)
             Assert.Equal(FormWindowState.Normal, LectMp3.My.MySettings.Default.WindowState)
+            Assert.False(f.NI.Visible)
             Assert.EndsWith("Fermeture du journal" & Environment.NewLine, p.Log)
         End Using
     End Sub
@@ -359,10 +362,8 @@ Public Class JobTests
             p.Text("pas du son", "Rock", "abime.wav")
             Dim f = p.Open()
             p.Check("Racine/Rock", True)
-            Prog.WaitFor(Function() f.LstFic.Items.Count = 2)
-            f.LstFic.SelectedItem = f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "bon")
-            Prog.Invoke(f.LstFic, "OnDoubleClick", EventArgs.Empty)
-            Prog.WaitFor(Function() p.Log.Contains("Lecture du fichier """ & vGood & """"))
+            p.Playing()
+            Assert.Contains("Info" & vbTab & "ClsAudio" & vbTab & "Lecture du fichier """ & vGood & """", p.Log)
             f.LstFic.SelectedItem = f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "abime")
             Prog.Invoke(f.LstFic, "OnDoubleClick", EventArgs.Empty)
 
