@@ -171,14 +171,12 @@ Public Class JobTests
             p.Check("Racine/Rock", True)
             Dim vFirst = p.Playing()
 
-            f.LstFic.SelectedItem = f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x IsNot vFirst)
-            Prog.Invoke(f.LstFic, "OnDoubleClick", EventArgs.Empty)
+            Prog.DoubleClick(f.LstFic, f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x IsNot vFirst))
             Assert.NotSame(vFirst, p.Playing())
 
             f.ChkShowSeparate.Checked = True
             Prog.WaitFor(Function() f.LstFicHeard.Items.Contains(vFirst))
-            f.LstFicHeard.SelectedItem = vFirst
-            Prog.Invoke(f.LstFicHeard, "OnDoubleClick", EventArgs.Empty)
+            Prog.DoubleClick(f.LstFicHeard, vFirst)
             Assert.Same(vFirst, p.Playing())
         End Using
     End Sub
@@ -211,7 +209,7 @@ Public Class JobTests
             p.Check("Racine/Rock", True)
             Dim vPlayed = p.Playing()
             f.CmdNext.PerformClick()
-            Dim vPlaying = p.Playing()
+            p.Playing()
             Assert.False(f.LstFicHeard.Visible)
 
             f.ChkShowSeparate.Checked = True
@@ -364,8 +362,7 @@ Public Class JobTests
             p.Check("Racine/Rock", True)
             p.Playing()
             Assert.Contains("Info" & vbTab & "ClsAudio" & vbTab & "Lecture du fichier """ & vGood & """", p.Log)
-            f.LstFic.SelectedItem = f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "abime")
-            Prog.Invoke(f.LstFic, "OnDoubleClick", EventArgs.Empty)
+            Prog.DoubleClick(f.LstFic, f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "abime"))
 
             Prog.WaitFor(Function() p.Log.Contains("Erreur" & vbTab & "ClsAudio.Start" & vbTab & "Exception non gérée"))
             Assert.Contains("Info" & vbTab & "LectMP3" & vbTab & "Démarrage", p.Log)

@@ -114,6 +114,11 @@ Friend Class Prog
         Return pObject.GetType.GetMethods(Flags).First(Function(m) m.Name = pName AndAlso m.GetParameters.Length = pArgs.Length).Invoke(pObject, pArgs)
     End Function
 
+    Friend Shared Sub DoubleClick(pList As ListBox, pItem As Object)
+        pList.SelectedItem = pItem
+        Invoke(pList, "OnDoubleClick", EventArgs.Empty)
+    End Sub
+
     Friend Shared Sub Key(pControl As Control, pKeys As Keys)
         Invoke(pControl, "OnKeyDown", New KeyEventArgs(pKeys))
         Pump()

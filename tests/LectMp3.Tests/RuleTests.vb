@@ -214,8 +214,7 @@ Public Class CtlTextTests
             p.Check("Racine/Rock", True)
             Dim vFirst = p.Playing()
             If vFirst.FileTitle <> "a" Then
-                f.LstFic.SelectedItem = f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "a")
-                Prog.Invoke(f.LstFic, "OnDoubleClick", EventArgs.Empty)
+                Prog.DoubleClick(f.LstFic, f.LstFic.Items.Cast(Of ClsFichier).First(Function(x) x.FileTitle = "a"))
             End If
             Prog.WaitFor(Function() t.TxtText.Text = "Original")
 
