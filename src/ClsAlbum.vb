@@ -143,10 +143,11 @@ Friend Class ClsAlbum
                 If Not vExiste Then
                     Dim vNewFichier As New ClsFichier(Me, vFileInfo)
                     ' Two files of one name with other extensions share a key: the second is
-                    ' logged and left out, as in the folder constructor.
+                    ' logged and its node taken out of the playlist, as in the folder constructor.
                     Try
                         mFichiers.Add(vNewFichier.ToString, vNewFichier)
                     Catch ex As Exception
+                        Me.Node.RemoveChild(vNewFichier.Node)
                         LanvoZo.NHLog.NHLog.AddLog("ClsAlbum.New", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
                     End Try
                 End If
@@ -217,6 +218,7 @@ Friend Class ClsAlbum
                     Catch ex As Exception
                         'On peut avoir deux fois le même fichier dans le même dossier lors du chargement de la playlist
                         '  Ex : Fichier.mp3 et Fichier.MP3, le système de fichier windows s'en fou mais pas le dictionnaire qui ne différencie pas Majuscule et Minuscule
+                        Me.Node.RemoveChild(vNewFichier.Node)
                         LanvoZo.NHLog.NHLog.AddLog("ClsAlbum.New", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
                     End Try
                 End If

@@ -62,6 +62,12 @@ Public Class ClsAlbumTests
             Assert.Equal("Rock", vRock.Text)
             Assert.Equal({"a", "b"}, CType(vRock.Tag, ClsAlbum).Fichiers.Keys)
             vDoc.Dispose()
+            ' The refused a.mp3 leaves no entry, which would name the audio file as its lyrics.
+            Dim vXml As New XmlDocument
+            vXml.Load(Prog.InDir("playlist.xml"))
+            Dim vFiles = vXml.SelectNodes("/playlist/album[@name='Rock']/file").Cast(Of XmlElement)
+            Assert.Equal({"a.wav", "b.mp3"}, vFiles.Select(Function(x) x.GetAttribute("url")))
+            Assert.All(vFiles, Sub(x) Assert.Equal("", x.GetAttribute("texte")))
         End Using
     End Sub
 
