@@ -224,7 +224,7 @@ Friend Class FrmPrinc
             Me.WindowState = My.MySettings.Default.WindowState
         End If
         System.Windows.Forms.Application.DoEvents()
-        Me.Select()
+        If Me.Visible Then Me.Select()
     End Sub
 
     Private Sub MnuClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuClose.Click
