@@ -305,7 +305,7 @@ Class ClsAudio
                     Else
                         lvLectEnCours = 0
                     End If
-                ElseIf mRead.Count > 0 Then
+                ElseIf mRead.Count > 0 Or mReaded.Count > 0 Then
                     If lvLectEnCours > 2 Then
                         MusicStop()
                         Me.Start()

@@ -159,6 +159,9 @@ Public Class JobTests
             f.MnuSuivant.PerformClick()
             Prog.WaitFor(Function() p.Playing() IsNot vSecond)
             Assert.NotSame(vFirst, p.Audio.Reading)
+            ' Next on the last unplayed file starts a new round.
+            f.CmdNext.PerformClick()
+            Assert.NotNull(p.Playing())
         End Using
     End Sub
 
