@@ -187,16 +187,16 @@ Class ClsAudio
         End If
     End Sub
     ''' <summary>
-    ''' The setter is ignored while nothing is loaded. IBasicAudio volume runs from -10000 (silence)
-    ''' to 0 (full) in hundredths of a decibel.
+    ''' The value is kept while nothing is loaded, and Start applies it to the next file. IBasicAudio
+    ''' volume runs from -10000 (silence) to 0 (full) in hundredths of a decibel.
     ''' </summary>
     Public Property Volume() As Integer
         Get
             Return mVolume
         End Get
         Set(ByVal Value As Integer)
+            mVolume = Value
             If Not MediaControl Is Nothing Then
-                mVolume = Value
                 BasicAudio.Volume = mVolume
             End If
         End Set

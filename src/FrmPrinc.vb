@@ -41,6 +41,8 @@ Friend Class FrmPrinc
         DocXml.Audio = Me.mAudio
         Me.CtlText.Audio = Me.mAudio
         Me.CtlInfoFichier.Audio = Me.mAudio
+        ' The slider shows the saved volume; the player gets it as on a slider move.
+        Me.TBVolume_Scroll(Me.TBVolume, System.EventArgs.Empty)
 
         Me.TVAlbum.Nodes.Clear()
         Me.TVAlbum.Nodes.Add(DocXml.GetTreeNode)

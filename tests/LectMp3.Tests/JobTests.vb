@@ -185,16 +185,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_VolumeSliderSetsThePlayerWhileAFileIsLoaded()
+    Public Sub Job09_SavedVolumeAndSliderSetThePlayer()
         Using p As New Prog
             p.Wav(30, "Rock", "a.wav")
             Dim f = p.Open()
             f.TBVolume.Value = 2
             Prog.Invoke(f.TBVolume, "OnScroll", EventArgs.Empty)
-            Assert.Equal(0, p.Audio.Volume)
-
             p.Check("Racine/Rock", True)
             p.Playing()
+            Assert.Equal(-800, CType(Prog.Field(p.Audio, "MediaControl"), QuartzTypeLib.IBasicAudio).Volume)
+        End Using
+
+        LectMp3.My.MySettings.Default.Volume = 7
+        LectMp3.My.MySettings.Default.Save()
+        Using p As New Prog
+            p.Wav(30, "Rock", "a.wav")
+            Dim f = p.Open()
+            p.Check("Racine/Rock", True)
+            p.Playing()
+            Assert.Equal(-300, CType(Prog.Field(p.Audio, "MediaControl"), QuartzTypeLib.IBasicAudio).Volume)
+
             f.TBVolume.Value = 4
             Prog.Invoke(f.TBVolume, "OnScroll", EventArgs.Empty)
             Assert.Equal(-600, p.Audio.Volume)
