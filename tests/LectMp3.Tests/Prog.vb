@@ -75,13 +75,16 @@ Friend Class Prog
     End Function
 
     ''' <summary>
-    ''' Waits until a file plays and the form has shown it, and returns the file.
+    ''' Waits until a file plays and the form and CtlInfoFichier, whose NewFile handler runs last,
+    ''' have shown it, and returns the file. Until then the audio thread holds the queue's lock,
+    ''' and a UI action that takes it would wait for ever.
     ''' </summary>
     Friend Function Playing() As ClsFichier
         Dim vFile As ClsFichier = Nothing
         WaitFor(Function()
                     vFile = Audio.Reading
-                    Return Audio.TimeTotal > 0 AndAlso vFile IsNot Nothing AndAlso Form.LblFile.Text = vFile.FileTitle
+                    Return Audio.TimeTotal > 0 AndAlso vFile IsNot Nothing AndAlso Form.LblFile.Text = vFile.FileTitle AndAlso
+                        Field(Form.CtlInfoFichier, "mActRead") Is vFile
                 End Function)
         Return vFile
     End Function
