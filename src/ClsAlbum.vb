@@ -53,9 +53,9 @@ Friend Class ClsAlbum
 
         EvtSelChange()
 
-        ' A child whose folder is gone removes its own XML node and throws. Any exception other
-        ' than ArgumentException discards everything loaded and repeats the pass over the shorter
-        ' child list. The loop ends only after a pass with no such exception.
+        ' A child whose folder is gone removes its own XML node and throws. That discards
+        ' everything loaded and repeats the pass over the shorter child list. The loop ends only
+        ' after a pass where no child removed its node.
         Dim vReload As Boolean = True
         While vReload
             vReload = False
@@ -71,9 +71,10 @@ Friend Class ClsAlbum
                             mFichiers.Add(vFile.ToString, vFile)
                         End If
                     Catch ex As Exception
-                        ' ArgumentException comes from a duplicate key in Add. That entry is
-                        ' skipped and the children are not reloaded.
-                        If Not (TypeOf (ex) Is ArgumentException) Then
+                        ' A child that throws and keeps its node, such as a duplicate key in Add
+                        ' or a folder that cannot be read, is skipped and the children are not
+                        ' reloaded.
+                        If vNode.ParentNode Is Nothing Then
                             vReload = True
                         End If
                     End Try
@@ -114,8 +115,15 @@ Friend Class ClsAlbum
                 Next
                 If Not vExiste Then
                     ' Creates the XML node for the folder and scans its own subfolders and files.
-                    Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
-                    mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    ' A folder that cannot be read is logged and its new node, the last one, taken
+                    ' out of the playlist.
+                    Try
+                        Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
+                        mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    Catch ex As Exception
+                        Me.Node.RemoveChild(Me.Node.LastChild)
+                        LanvoZo.NHLog.NHLog.AddLog("ClsAlbum.New", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
+                    End Try
                 End If
             Next
         End If
@@ -186,8 +194,13 @@ Friend Class ClsAlbum
                     End If
                 Next
                 If Not vExiste Then
-                    Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
-                    mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    Try
+                        Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
+                        mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    Catch ex As Exception
+                        Me.Node.RemoveChild(Me.Node.LastChild)
+                        LanvoZo.NHLog.NHLog.AddLog("ClsAlbum.New", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
+                    End Try
                 End If
             Next
         End If

@@ -39,8 +39,9 @@ Class ClsDocument
             End If
         End If
 
-        ' Unlike ClsAlbum, every exception here, duplicate names included, discards all albums and
-        ' repeats the pass.
+        ' As in ClsAlbum, an album whose folder is gone removes its node and throws, which discards
+        ' all albums and repeats the pass. One that keeps its node, such as a duplicate name, is
+        ' skipped.
         Dim vReload As Boolean = True
         While vReload
             vReload = False
@@ -54,7 +55,7 @@ Class ClsDocument
                             mAlbums.Add(vAlbum.Name, vAlbum)
                             Application.DoEvents()
                         Catch ex As Exception
-                            vReload = True
+                            If vNode.ParentNode Is Nothing Then vReload = True
                         End Try
                     End If
                 Next
@@ -83,8 +84,14 @@ Class ClsDocument
                     End If
                 Next
                 If Not vExiste Then
-                    Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
-                    mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    ' As in ClsAlbum, a folder that cannot be read is logged and left out.
+                    Try
+                        Dim vNewAlbum As New ClsAlbum(Me, vDirInfo)
+                        mAlbums.Add(vNewAlbum.Name, vNewAlbum)
+                    Catch ex As Exception
+                        Document.DocumentElement.RemoveChild(Document.DocumentElement.LastChild)
+                        LanvoZo.NHLog.NHLog.AddLog("ClsDocument.LoadData", "Exception non gérée : " & ex.ToString, LanvoZo.NHLog.NHLog.EPrio.Haute)
+                    End Try
                 End If
             Next
         End If

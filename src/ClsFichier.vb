@@ -24,8 +24,10 @@ Friend Class ClsFichier
 
             mFileName = Path.Combine(pParent.Path, GetAttribut("url"))
             If Not File.Exists(mFileName) Then
+                ' DelNode disposes this object and clears mFileName, so the message comes first.
+                Dim vMessage As String = "Le fichier """ & mFileName & """ n'existe pas"
                 DelNode()
-                Throw New Exception("Le fichier """ & mFileName & """ n'existe pas")
+                Throw New Exception(vMessage)
             End If
 
             mTextFile = GetAttribut("texte")
@@ -81,7 +83,7 @@ Friend Class ClsFichier
 
             mFileName = pFichier.FullName
             SetAttribut("url", pFichier.Name)
-            SetAttribut("texte", pFichier.Name)
+            SetAttribut("texte", "")
 
             If mTextFile = "" Then
                 mTextFile = Path.GetFileNameWithoutExtension(mFileName) & ".txt"

@@ -46,12 +46,14 @@ End Class
 Public Class ClsAlbumTests
 
     <Fact>
-    Public Sub TwoFilesOfOneNameLoadAgain()
+    Public Sub TwoFilesOrAlbumsOfOneNameLoadAgain()
         Using p As New Prog
             p.Wav(1, "Rock", "a.mp3")
             p.Wav(1, "Rock", "a.wav")
             p.Wav(1, "Rock", "b.mp3")
             p.Open().Close()
+            ' A second album node of the same name is skipped, with the entries it makes.
+            File.WriteAllText(Prog.InDir("playlist.xml"), File.ReadAllText(Prog.InDir("playlist.xml")).Replace("</playlist>", "<album name=""Rock"" /></playlist>"))
 
             Dim vDoc As ClsDocument = Nothing
             Dim vLoad As New Threading.Thread(Sub() vDoc = New ClsDocument(Prog.InDir("playlist.xml"))) With {.IsBackground = True}
@@ -62,12 +64,13 @@ Public Class ClsAlbumTests
             Assert.Equal("Rock", vRock.Text)
             Assert.Equal({"a", "b"}, CType(vRock.Tag, ClsAlbum).Fichiers.Keys)
             vDoc.Dispose()
-            ' The refused a.mp3 leaves no entry, which would name the audio file as its lyrics.
+            ' The refused a.mp3 leaves no entry, and no entry, the skipped album's too, names its
+            ' audio file as its lyrics.
             Dim vXml As New XmlDocument
             vXml.Load(Prog.InDir("playlist.xml"))
-            Dim vFiles = vXml.SelectNodes("/playlist/album[@name='Rock']/file").Cast(Of XmlElement)
+            Dim vFiles = vXml.SelectNodes("/playlist/album[1]/file").Cast(Of XmlElement)
             Assert.Equal({"a.wav", "b.mp3"}, vFiles.Select(Function(x) x.GetAttribute("url")))
-            Assert.All(vFiles, Sub(x) Assert.Equal("", x.GetAttribute("texte")))
+            Assert.All(vXml.SelectNodes("//file").Cast(Of XmlElement), Sub(x) Assert.Equal("", x.GetAttribute("texte")))
         End Using
     End Sub
 
