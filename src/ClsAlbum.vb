@@ -19,8 +19,8 @@ Friend Class ClsAlbum
     Private mNode As TreeNode = Nothing
     Private mAudio As ClsAudio = Nothing
     ''' <summary>
-    ''' True while the Selected setter runs. A nested set returns at once, and SetSel does not
-    ''' notify the parent during the update.
+    ''' True while the Selected setter runs. A nested set returns at once, and SetSel neither
+    ''' notifies the parent nor changes the queue during the update.
     ''' </summary>
     Private mInPropertySet As Boolean = False 'accesseur de propriété
 
@@ -388,7 +388,8 @@ Friend Class ClsAlbum
         Else
             SetAttribut("selected", "0")
         End If
-        EvtSelChange()
+        ' During the Selected setter, its own EvtSelChange queues or removes the files once.
+        If Not mInPropertySet Then EvtSelChange()
     End Sub
 
     ''' <summary>

@@ -56,21 +56,25 @@ Public Class JobTests
         Using p As New Prog
             p.Wav(30, "Rock", "a.wav")
             p.Wav(30, "Rock", "Live", "b.wav")
+            p.Wav(30, "Rock", "Studio", "d.wav")
             p.Wav(30, "Jazz", "c.wav")
             Dim f = p.Open()
             Dim vListed = Function() String.Join(",", f.LstFic.Items.Cast(Of Object).Select(Function(o) o.ToString).Distinct.OrderBy(Function(s) s))
 
             Dim vRock = p.Check("Racine/Rock", True)
-            Prog.WaitFor(Function() vListed() = "a,b")
+            ' Each file is queued once, Rock's own as well as its two sub-albums'.
+            Dim vQueued = p.Audio.ToRead.ToArray
+            Assert.Equal(vQueued.Distinct, vQueued)
+            Prog.WaitFor(Function() vListed() = "a,b,d")
             Assert.True(vRock.Nodes(0).Checked)
             p.Playing()
 
             p.Check("Racine/Rock/Live", False)
-            Prog.WaitFor(Function() vListed() = "")
+            Prog.WaitFor(Function() vListed() = "d")
             Assert.False(vRock.Checked)
 
             p.Check("Racine", True)
-            Prog.WaitFor(Function() vListed() = "a,b,c")
+            Prog.WaitFor(Function() vListed() = "a,b,c,d")
             Assert.True(vRock.Checked AndAlso vRock.Nodes(0).Checked)
             p.Playing()
 
