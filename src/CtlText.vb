@@ -118,17 +118,18 @@ Friend Class CtlText : Inherits System.Windows.Forms.UserControl
         Else
             'On stoppe l'edition 
             If Me.mActRead Is Me.mModifFic Then
-                ' Changed text is reverted to the saved lyrics and the edit goes on; unchanged
-                ' text just ends the edit.
-                If Me.TxtText.Text = Me.mModifFic.Texte Then
+                ' The box is reverted to the saved lyrics, line ends normalised as shown. If that
+                ' changed it, the edit goes on; unchanged text just ends the edit.
+                Dim vText As String = Me.TxtText.Text
+                Me.TxtText.Text = Me.mModifFic.Texte
+                Me.ControleEndLine()
+                If vText = Me.TxtText.Text Then
                     'Aucune modif, on annule juste 
                     Me.mModifFic = Nothing
                     Me.RefreshValues()
                 Else
                     'Modif en cours, on recharge le texte d'origine
-                    Me.TxtText.Text = Me.mModifFic.Texte
                     Me.CmdModif.Text = "&Annuler l'édition"
-                    Me.ControleEndLine()
                 End If
 
             Else

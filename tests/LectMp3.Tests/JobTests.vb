@@ -254,6 +254,10 @@ Public Class JobTests
             Prog.WaitFor(Function() t.TxtText.Text = "Première ligne" & vbCrLf & "Deuxième ligne")
             Assert.Equal("Chanson", t.LblAct.Text)
             Prog.WaitFor(Function() t.TxtText.SelectionStart > 0)
+            ' An edit left unchanged ends, though the file's line ends differ from the box's.
+            t.CmdModif.PerformClick()
+            Prog.Key(t.TxtText, Keys.Escape)
+            Assert.True(t.TxtText.ReadOnly)
 
             t.CmdModif.PerformClick()
             Assert.False(t.TxtText.ReadOnly)
