@@ -208,10 +208,12 @@ Class ClsAudio
     Public Sub MusicStop()
         SyncLock Me
             If MediaControl IsNot Nothing Then
-                If mReading IsNot Nothing AndAlso mReaded.IndexOf(mReading) = -1 Then
-                    mReaded.Add(mReading)
-                    mReading = Nothing
-                End If
+                SyncLock mReaded
+                    If mReading IsNot Nothing AndAlso mReaded.IndexOf(mReading) = -1 Then
+                        mReaded.Add(mReading)
+                        mReading = Nothing
+                    End If
+                End SyncLock
 
                 MediaControl.Stop()
                 MediaControl = Nothing

@@ -312,7 +312,7 @@ Friend Class FrmPrinc
             Dim d As New SetTextCallback(AddressOf mAudio_NewFile)
             Me.Invoke(d, New Object() {pNewFile})
         Else
-            Me.GPLstFic.Text = "Liste des fichiers (" & Me.LstFic.Items.Count + IIF(Me.LstFicHeard.Visible, Me.LstFicHeard.Items.Count + IIF(Me.mAudio.Reading IsNot Nothing, 1, 0), 0) & "), reste " & Me.mAudio.ToRead.Count & " à lire"
+            Me.GPLstFic.Text = "Liste des fichiers (" & Me.LstFic.Items.Count + IIF(Me.ChkShowSeparate.Checked, Me.LstFicHeard.Items.Count + IIF(Me.mAudio.Reading IsNot Nothing, 1, 0), 0) & "), reste " & Me.mAudio.ToRead.Count & " à lire"
 
             Me.mPrecFile = pNewFile
             If Me.mPrecFile Is Nothing Then Exit Sub
