@@ -1,6 +1,6 @@
 Imports System.Threading
 Imports System.Windows.Forms
-Imports NHLog
+Imports LanvoZo.NHLog
 Imports System.Timers
 
 ''' <summary>
