@@ -3,15 +3,15 @@ Option Explicit On
 Imports LanvoZo.NHLog
 
 ''' <summary>
-''' Plays one file at a time through a DirectShow filter graph. mRead holds songs not yet played
-''' this round and mReaded holds played ones; a background thread moves to the next song.
+''' Plays one file at a time through a DirectShow filter graph. mToRead holds songs not yet
+''' played this round and mReaded holds played ones; a background thread moves to the next song.
 ''' </summary>
 Class ClsAudio
     Private MediaControl As QuartzTypeLib.FilgraphManager
     Private mIsPaused As Boolean = False
     Private mVolume As Integer = 0
     Private mReaded As New List(Of ClsFichier)
-    Private mRead As New List(Of ClsFichier)
+    Private mToRead As New List(Of ClsFichier)
     Private mReading As ClsFichier = Nothing
     Private mThread As Threading.Thread = Nothing
     Private mCanRun As Boolean = True
@@ -25,7 +25,7 @@ Class ClsAudio
     End Sub
     Public ReadOnly Property ToRead() As List(Of ClsFichier)
         Get
-            Return mRead
+            Return mToRead
         End Get
     End Property
     Public ReadOnly Property Readed() As List(Of ClsFichier)
@@ -59,8 +59,7 @@ Class ClsAudio
         End Get
     End Property
     Public Function Paused() As Boolean
-        Dim lv As Boolean = Me.IsPaused
-        Return lv
+        Return Me.IsPaused
     End Function
     Public Sub Start(Optional ByVal pFile As ClsFichier = Nothing)
         Try
@@ -68,23 +67,23 @@ Class ClsAudio
                 MusicStop()
             End If
 
-            SyncLock mRead
+            SyncLock mToRead
                 If pFile Is Nothing Then
                     Do
-                        If mRead.Count > 2 Then
+                        If mToRead.Count > 2 Then
                             Dim lv As Integer
                             Do
                                 ' CInt rounds, so Rnd() * Count can reach Count; for example,
                                 ' Count 5 with Rnd 0.95 gives 4.75, which rounds to 5, and the
                                 ' index is drawn again.
-                                lv = CInt(Rnd() * mRead.Count)
-                            Loop Until lv < mRead.Count Or mRead.Count = 0
+                                lv = CInt(Rnd() * mToRead.Count)
+                            Loop Until lv < mToRead.Count Or mToRead.Count = 0
 
-                            mReading = mRead.Item(lv)
+                            mReading = mToRead.Item(lv)
                             ' Songs already flagged as played move to mReaded; files that no
                             ' longer exist leave the queue.
                             If mReading.Readed Then
-                                mRead.Remove(mReading)
+                                mToRead.Remove(mReading)
                                 SyncLock mReaded
                                     mReaded.Add(mReading)
                                 End SyncLock
@@ -93,22 +92,22 @@ Class ClsAudio
                             ElseIf mReading.Exist Then
                                 Exit Do
                             Else
-                                mRead.Remove(mReading)
+                                mToRead.Remove(mReading)
                                 mReading = Nothing
                                 Continue Do
                             End If
-                        ElseIf mRead.Count = 0 Then
+                        ElseIf mToRead.Count = 0 Then
                             'pas de nouvelle chanson
                             'déplacage des anciennes chansons lues
                             If mReaded.Count > 0 Then
                                 SyncLock mReaded
-                                    mRead.AddRange(mReaded)
+                                    mToRead.AddRange(mReaded)
                                     mReaded.Clear()
                                 End SyncLock
-                                For Each fichier As ClsFichier In mRead
+                                For Each fichier As ClsFichier In mToRead
                                     fichier.Readed = False
                                 Next
-                                If mRead.Count > 0 Then
+                                If mToRead.Count > 0 Then
                                     Continue Do
                                 Else
                                     Exit Sub
@@ -120,9 +119,9 @@ Class ClsAudio
                         Else
                             ' With one or two songs, the last one is taken instead of a random
                             ' one.
-                            mReading = mRead.Item(mRead.Count - 1)
+                            mReading = mToRead.Item(mToRead.Count - 1)
                             If mReading.Readed Then
-                                mRead.Remove(mReading)
+                                mToRead.Remove(mReading)
                                 SyncLock mReaded
                                     mReaded.Add(mReading)
                                 End SyncLock
@@ -131,7 +130,7 @@ Class ClsAudio
                             ElseIf mReading.Exist Then
                                 Exit Do
                             Else
-                                mRead.Remove(mReading)
+                                mToRead.Remove(mReading)
                                 mReading = Nothing
                                 Continue Do
                             End If
@@ -149,8 +148,8 @@ Class ClsAudio
                 End If
                 ' Removes every copy from both lists: the playing song is in neither, as Reading,
                 ' until MusicStop counts it as played.
-                While mRead.IndexOf(mReading) <> -1
-                    mRead.Remove(mReading)
+                While mToRead.IndexOf(mReading) <> -1
+                    mToRead.Remove(mReading)
                 End While
                 While mReaded.IndexOf(mReading) <> -1
                     mReaded.Remove(mReading)
@@ -260,16 +259,15 @@ Class ClsAudio
     ''' </summary>
     Private Sub SubThread()
         Try
-            Dim lvLectEnCours As Integer = 0
-            Dim lv2 As Integer
+            Dim lvIdlePolls As Integer = 0
 
-            SyncLock mRead
-                For lv As Integer = 0 To mRead.Count - 1
-                    If lv > mRead.Count - 1 Then Exit For
-                    If mRead.Item(lv).Readed Then
+            SyncLock mToRead
+                For lv As Integer = 0 To mToRead.Count - 1
+                    If lv > mToRead.Count - 1 Then Exit For
+                    If mToRead.Item(lv).Readed Then
                         SyncLock mReaded
-                            mReaded.Add(mRead.Item(lv))
-                            mRead.RemoveAt(lv)
+                            mReaded.Add(mToRead.Item(lv))
+                            mToRead.RemoveAt(lv)
                             lv -= 1
                         End SyncLock
                     End If
@@ -285,47 +283,47 @@ Class ClsAudio
                     ' polls in a row before the next song starts; an earlier position resets the
                     ' count.
                     If CType(lvLect, QuartzTypeLib.IMediaPosition).CurrentPosition >= CType(lvLect, QuartzTypeLib.IMediaPosition).Duration - 0.2 Then
-                        If lvLectEnCours > 2 Then
+                        If lvIdlePolls > 2 Then
                             MusicStop()
                             Me.Start()
-                            lvLectEnCours = 0
-                            SyncLock mRead
-                                For lv As Integer = 0 To mRead.Count - 1
-                                    If lv > mRead.Count - 1 Then Exit For
-                                    If mRead.Item(lv).Readed Then
+                            lvIdlePolls = 0
+                            SyncLock mToRead
+                                For lv As Integer = 0 To mToRead.Count - 1
+                                    If lv > mToRead.Count - 1 Then Exit For
+                                    If mToRead.Item(lv).Readed Then
                                         SyncLock mReaded
-                                            mReaded.Add(mRead.Item(lv))
-                                            mRead.RemoveAt(lv)
+                                            mReaded.Add(mToRead.Item(lv))
+                                            mToRead.RemoveAt(lv)
                                             lv -= 1
                                         End SyncLock
                                     End If
                                 Next
                             End SyncLock
                         Else
-                            lvLectEnCours += 1
+                            lvIdlePolls += 1
                         End If
                     Else
-                        lvLectEnCours = 0
+                        lvIdlePolls = 0
                     End If
-                ElseIf mRead.Count > 0 Or mReaded.Count > 0 Then
-                    If lvLectEnCours > 2 Then
+                ElseIf mToRead.Count > 0 Or mReaded.Count > 0 Then
+                    If lvIdlePolls > 2 Then
                         MusicStop()
                         Me.Start()
-                        lvLectEnCours = 0
-                        SyncLock mRead
-                            For lv2 = 0 To mRead.Count - 1
-                                If lv2 > mRead.Count - 1 Then Exit For
-                                If mRead.Item(lv2).Readed Then
+                        lvIdlePolls = 0
+                        SyncLock mToRead
+                            For lv As Integer = 0 To mToRead.Count - 1
+                                If lv > mToRead.Count - 1 Then Exit For
+                                If mToRead.Item(lv).Readed Then
                                     SyncLock mReaded
-                                        mReaded.Add(mRead.Item(lv2))
-                                        mRead.RemoveAt(lv2)
-                                        lv2 -= 1
+                                        mReaded.Add(mToRead.Item(lv))
+                                        mToRead.RemoveAt(lv)
+                                        lv -= 1
                                     End SyncLock
                                 End If
                             Next
                         End SyncLock
                     Else
-                        lvLectEnCours += 1
+                        lvIdlePolls += 1
                     End If
                 End If
 
