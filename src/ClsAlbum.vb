@@ -16,7 +16,7 @@ Friend Class ClsAlbum
     Private mPath As String
 
     Private mSelected As Boolean
-    Private mNode As TreeNode = Nothing
+    Private mTreeNode As TreeNode = Nothing
     Private mAudio As ClsAudio = Nothing
     ''' <summary>
     ''' True while the Selected setter runs. A nested set returns at once, and SetSel neither
@@ -132,7 +132,7 @@ Friend Class ClsAlbum
         'On récupères les fichiers dans le dossier actuel
         Dim vListFileInfo As New List(Of IO.FileInfo)
         ' Each extension is queried separately, so the list is grouped by extension, not by name.
-        Dim vFiltre() As String = "wav;mp3;wma;mid".Split(CChar(";"))
+        Dim vFiltre() As String = "wav;mp3;wma;mid".Split(";"c)
         For Each vExt As String In vFiltre
             vListFileInfo.AddRange(vDir.GetFiles("*." & vExt))
         Next
@@ -207,7 +207,7 @@ Friend Class ClsAlbum
 
         'On récupères les fichiers dans le dossier actuel
         Dim vListFileInfo As New List(Of IO.FileInfo)
-        Dim vFiltre() As String = "wav;mp3;wma;mid".Split(CChar(";"))
+        Dim vFiltre() As String = "wav;mp3;wma;mid".Split(";"c)
         For Each vExt As String In vFiltre
             vListFileInfo.AddRange(pDir.GetFiles("*." & vExt))
         Next
@@ -275,12 +275,12 @@ Friend Class ClsAlbum
         ThrowDispose()
         Dim vNodeChild As New List(Of TreeNode)
         Dim vNode As TreeNode
-        Dim vSel2 As Boolean = True
+        Dim vAllSelected As Boolean = True
         For Each vAlbum In mAlbums.Values
             Dim vNodeN As TreeNode = vAlbum.GetTreeNode
             If vNodeN IsNot Nothing Then vNodeChild.Add(vNodeN)
             If vAlbum.Selected = False Then
-                vSel2 = False
+                vAllSelected = False
             End If
         Next
 
@@ -295,15 +295,15 @@ Friend Class ClsAlbum
         End If
 
 
-        If mSelected <> vSel2 And vNodeChild.Count > 0 Then
-            Me.SetSel(vSel2)
+        If mSelected <> vAllSelected And vNodeChild.Count > 0 Then
+            Me.SetSel(vAllSelected)
         End If
 
         vNode.Checked = mSelected
-        ' Tag links the tree node back to this album. mNode lets later selection changes update
-        ' the checkbox.
+        ' Tag links the tree node back to this album. mTreeNode lets later selection changes
+        ' update the checkbox.
         vNode.Tag = Me
-        mNode = vNode
+        mTreeNode = vNode
         Return vNode
     End Function
 
@@ -353,7 +353,7 @@ Friend Class ClsAlbum
             For Each vAlbum In mAlbums.Values
                 vAlbum.Selected = pValue 'ajout pour le controle de la méthode propriété de Selected de ClsFichier
             Next
-            If mNode IsNot Nothing Then mNode.Checked = pValue
+            If mTreeNode IsNot Nothing Then mTreeNode.Checked = pValue
             If TypeOf (Me.Parent) Is ClsAlbum Then
                 CType(Me.Parent, ClsAlbum).CtrlSel()
             End If
@@ -382,7 +382,7 @@ Friend Class ClsAlbum
         If Not mInPropertySet AndAlso TypeOf (Me.Parent) Is ClsAlbum Then
             CType(Me.Parent, ClsAlbum).CtrlSel()
         End If
-        If mNode IsNot Nothing Then mNode.Checked = mSelected
+        If mTreeNode IsNot Nothing Then mTreeNode.Checked = mSelected
         If mSelected Then
             SetAttribut("selected", "1")
         Else
@@ -397,15 +397,15 @@ Friend Class ClsAlbum
     ''' own value stands. The attribute is rewritten either way.
     ''' </summary>
     Private Sub CtrlSel()
-        Dim vSel2 As Boolean = True
+        Dim vAllSelected As Boolean = True
         For Each vAlbum As ClsAlbum In mAlbums.Values
             If vAlbum.Selected = False Then
-                vSel2 = False
+                vAllSelected = False
             End If
         Next
 
-        If mSelected <> vSel2 And mAlbums.Count > 0 Then
-            Me.SetSel(vSel2)
+        If mSelected <> vAllSelected And mAlbums.Count > 0 Then
+            Me.SetSel(vAllSelected)
         End If
 
         If mSelected Then
