@@ -149,7 +149,7 @@ Class ClsDocument
         End Get
     End Property
 
-    Public ReadOnly Property Fichiers As SortedList(Of String, ClsAlbum)
+    Public ReadOnly Property Albums As SortedList(Of String, ClsAlbum)
         Get
             ThrowDispose()
             Return mAlbums

@@ -14,7 +14,7 @@ Public Class ClsFichierTests
             ' The first load makes the entries from the disk, the second from playlist.xml.
             For vLoad = 1 To 2
                 Dim vDoc As New ClsDocument(Prog.InDir("playlist.xml"))
-                Dim vFiles = vDoc.Fichiers("Rock").Fichiers
+                Dim vFiles = vDoc.Albums("Rock").Fichiers
                 Dim vInfo = Function(pKey As String) String.Join("|", vFiles(pKey).Auteur, vFiles(pKey).Album, vFiles(pKey).Title)
                 Assert.Equal("||Seul titre", vInfo("Seul titre"))
                 Assert.Equal("Artiste||Titre", vInfo("Artiste - Titre"))
@@ -31,7 +31,7 @@ Public Class ClsFichierTests
             p.Wav(1, "Rock", "a.wav")
             Dim vLyrics = p.Text("%0041%00e9%00G1 100% %263A%00", "Rock", "a.txt")
             Dim vDoc As New ClsDocument(Prog.InDir("playlist.xml"))
-            Dim vFile = vDoc.Fichiers("Rock").Fichiers("a")
+            Dim vFile = vDoc.Albums("Rock").Fichiers("a")
             Assert.Equal("Aé%00G1 100% " & ChrW(&H263A) & "%00", vFile.Texte)
 
             vFile.Texte = ""
@@ -82,7 +82,7 @@ Public Class ClsAlbumTests
             p.Text("<playlist><album name=""Rock"" selected=""1""><album name=""Live"" selected=""1"" />" &
                    "<album name=""Studio"" selected=""0"" /></album></playlist>", "playlist.xml")
             Dim vDoc As New ClsDocument(Prog.InDir("playlist.xml"))
-            Dim vRock = vDoc.Fichiers("Rock")
+            Dim vRock = vDoc.Albums("Rock")
             Assert.True(vRock.Selected)
             Dim vNode = vDoc.GetTreeNode.Nodes(0)
             Assert.False(vRock.Selected)
