@@ -16,7 +16,7 @@ Friend Class FrmPrinc
     ''' Last file reported by NewFile. Nothing means no title is playing, and the refresh tick shows
     ''' the idle state.
     ''' </summary>
-    Private mPrecFile As ClsFichier = Nothing
+    Private mActRead As ClsFichier = Nothing
     Private mInSelectTV As Boolean = False
     ''' <summary>
     ''' The playlist, created by Analyse.
@@ -115,7 +115,7 @@ Friend Class FrmPrinc
         End If
 
         ' Nothing playing shows a half-filled bar: Value 1 of Maximum 2.
-        If Me.mPrecFile Is Nothing OrElse Me.mAudio Is Nothing Then
+        If Me.mActRead Is Nothing OrElse Me.mAudio Is Nothing Then
             Me.LblFile.Text = "Aucun titre ne joue actuellement"
             Me.PB.Maximum = 2
             Me.PB.Minimum = 0
@@ -314,17 +314,17 @@ Friend Class FrmPrinc
         Else
             Me.GPLstFic.Text = "Liste des fichiers (" & Me.LstFic.Items.Count + IIF(Me.ChkShowSeparate.Checked, Me.LstFicHeard.Items.Count + IIF(Me.mAudio.Reading IsNot Nothing, 1, 0), 0) & "), reste " & Me.mAudio.ToRead.Count & " à lire"
 
-            Me.mPrecFile = pNewFile
-            If Me.mPrecFile Is Nothing Then Exit Sub
-            Me.LblFile.Text = Me.mPrecFile.FileTitle
+            Me.mActRead = pNewFile
+            If Me.mActRead Is Nothing Then Exit Sub
+            Me.LblFile.Text = Me.mActRead.FileTitle
 
-            If Me.mPrecFile IsNot Nothing Then
+            If Me.mActRead IsNot Nothing Then
                 ' NotifyIcon.Text is limited to 63 characters. Longer titles are cut to 60 plus
                 ' "..." to land exactly on 63.
-                If Me.mPrecFile.ToString.Length > 63 Then
-                    Me.NI.Text = Strings.Left(Me.mPrecFile.ToString, 60) & "..."
+                If Me.mActRead.ToString.Length > 63 Then
+                    Me.NI.Text = Strings.Left(Me.mActRead.ToString, 60) & "..."
                 Else
-                    Me.NI.Text = Me.mPrecFile.ToString
+                    Me.NI.Text = Me.mActRead.ToString
                 End If
             End If
         End If
