@@ -48,24 +48,24 @@ Friend Class ClsFichier
                 mReaded = False
             End Try
 
-            Dim Value = Path.GetFileNameWithoutExtension(mFileName)
+            Dim vFileTitle = Path.GetFileNameWithoutExtension(mFileName)
             ' "Artist - Album - Title" gives three parts; empty pieces are dropped, so " - Title"
             ' yields only a title.
-            Dim Values() = Value.Split(New String() {" - "}, StringSplitOptions.RemoveEmptyEntries)
+            Dim vParts() = vFileTitle.Split(New String() {" - "}, StringSplitOptions.RemoveEmptyEntries)
 
-            Select Case Values.Length
+            Select Case vParts.Length
                 Case 1
                     mAuteur = ""
                     mAlbum = ""
-                    mTitle = Values(0)
+                    mTitle = vParts(0)
                 Case 2
-                    mAuteur = Values(0)
+                    mAuteur = vParts(0)
                     mAlbum = ""
-                    mTitle = Values(1)
+                    mTitle = vParts(1)
                 Case 3
-                    mAuteur = Values(0)
-                    mAlbum = Values(1)
-                    mTitle = Values(2)
+                    mAuteur = vParts(0)
+                    mAlbum = vParts(1)
+                    mTitle = vParts(2)
                 ' Zero parts or more than three cannot be mapped.
                 Case Else
                     mAuteur = "Non récupérable"
@@ -95,22 +95,22 @@ Friend Class ClsFichier
             mReaded = False
             SetAttribut("read", "0")
 
-            Dim Value = Path.GetFileNameWithoutExtension(mFileName)
-            Dim Values() = Value.Split(New String() {" - "}, StringSplitOptions.RemoveEmptyEntries)
+            Dim vFileTitle = Path.GetFileNameWithoutExtension(mFileName)
+            Dim vParts() = vFileTitle.Split(New String() {" - "}, StringSplitOptions.RemoveEmptyEntries)
 
-            Select Case Values.Length
+            Select Case vParts.Length
                 Case 1
                     mAuteur = ""
                     mAlbum = ""
-                    mTitle = Values(0)
+                    mTitle = vParts(0)
                 Case 2
-                    mAuteur = Values(0)
+                    mAuteur = vParts(0)
                     mAlbum = ""
-                    mTitle = Values(1)
+                    mTitle = vParts(1)
                 Case 3
-                    mAuteur = Values(0)
-                    mAlbum = Values(1)
-                    mTitle = Values(2)
+                    mAuteur = vParts(0)
+                    mAlbum = vParts(1)
+                    mTitle = vParts(2)
                 Case Else
                     mAuteur = "Non récupérable"
                     mAlbum = "Non récupérable"
