@@ -146,10 +146,10 @@ Friend Class CtlText : Inherits System.Windows.Forms.UserControl
         ' Only text with exactly one kind of separator is rewritten, e.g. "a" Lf "b" becomes "a"
         ' CrLf "b". Text with both or neither is left as is.
         If txt.IndexOf(ControlChars.Lf) = -1 Xor txt.IndexOf(ControlChars.Cr) = -1 Then
-            Dim Tab() As String = txt.Split(ControlChars.Lf)
+            Dim vLines() As String = txt.Split(ControlChars.Lf)
             ' A single piece means there was no Lf, so Cr is the lone separator.
-            If Tab.Length = 1 Then Tab = txt.Split(ControlChars.Cr)
-            txt = String.Join(vbCrLf, Tab)
+            If vLines.Length = 1 Then vLines = txt.Split(ControlChars.Cr)
+            txt = String.Join(vbCrLf, vLines)
             Me.TxtText.Text = txt
         End If
     End Sub
