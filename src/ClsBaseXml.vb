@@ -49,7 +49,7 @@ Friend MustInherit Class ClsBaseXml
     ''' ObjectDisposedException.
     ''' </summary>
     Protected Sub ThrowDispose()
-        If mDocument Is Nothing Then Throw New ObjectDisposedException("ClsBaseBddXml")
+        If mDocument Is Nothing Then Throw New ObjectDisposedException("ClsBaseXml")
     End Sub
 
     ''' <summary>
